@@ -233,7 +233,7 @@ Public Class mFrmMT2361
             '==== ヘッダーの表示 ====
             .CntHP.mcntHP_Init()
             .CntHP.mcntHP_NAME(0) = gHeaderTitle
-            .CntHP.mcntHP_NAME(1) = gstrName
+            .CntHP.mcntHP_NAME(1) = gstrIni名称
             .CntHP.mcntHP_NAME(2) = gstrVER
             .CntHP.mcntHP_NAME(3) = "店舗番号:"
             .CntHP.mcntHP_NAME(4) = Format(gintIni店舗, "####0")
@@ -319,6 +319,7 @@ Public Class mFrmMT2361
             .mblnChk_Cancel = False
 
             .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
+            .glngIni担当者 = glngIni担当者
             .CntHP.mcntHP_Disp()
             .Fkey(1) = True
             .Fkey(3) = True

@@ -1,0 +1,3 @@
+Public Class FrmMT2361_設定
+    Inherits Form
+End Class

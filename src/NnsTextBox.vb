@@ -1,0 +1,5 @@
+Namespace Global.NnsTextBox
+    Public Class NnsTextBox
+        Inherits TextBox
+    End Class
+End Namespace
