@@ -7,6 +7,7 @@ Public Class mFrmRptPrint
 
 #Region " 変数定義 "
     Private mobjViewer As DataDynamics.ActiveReports.Viewer
+    Private mobjRpt As RptMT2361_Out
 #End Region
 
 #Region " 画面処理 "
@@ -23,11 +24,11 @@ Public Class mFrmRptPrint
     End Sub
 
     Private Sub mFrmRptPrint_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        Dim objRpt As New RptMT2361_Out
         Dim strPrinter As String
 
         Me.Cursor = Cursors.WaitCursor
-        objRpt.Run()
+        mobjRpt = New RptMT2361_Out
+        mobjRpt.Run()
         Me.Cursor = Cursors.Default
 
         Select Case gintPrintType
@@ -35,7 +36,7 @@ Public Class mFrmRptPrint
                 mobjViewer = New DataDynamics.ActiveReports.Viewer
                 With mobjViewer
                     .Dock = DockStyle.Fill
-                    .Document = objRpt.Document
+                    .Document = mobjRpt.Document
                 End With
                 Me.Controls.Add(mobjViewer)
                 mobjViewer.Focus()
@@ -44,12 +45,21 @@ Public Class mFrmRptPrint
                 If strPrinter = "" Then
                     strPrinter = gstrIniプリンター
                 End If
-                objRpt.Document.Print(strPrinter)
+                mobjRpt.Document.Print(strPrinter)
                 Me.Close()
             Case 3  'ＰＤＦ
-                objRpt.Document.ExportPdf(gobjCommDB.mstrCSV_Write_File_Name)
+                mobjRpt.Document.ExportPdf(gobjCommDB.mstrCSV_Write_File_Name)
                 Me.Close()
         End Select
+    End Sub
+
+    '頁の画像を解放
+    Private Sub mFrmRptPrint_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        If mobjRpt IsNot Nothing Then
+            For Each bmp As Bitmap In mobjRpt.Document.Pages
+                bmp.Dispose()
+            Next
+        End If
     End Sub
 
     'Esc で閉じる

@@ -2,6 +2,7 @@
 ' 独自XMLのレイアウト(.rpx)を読み、帳票のイベントを順に起こしてセクションを頁に配置し、
 ' 最後に System.Drawing で頁を描く(総頁数が決まってから描くため)
 Imports System.Drawing
+Imports System.Drawing.Imaging
 Imports System.Globalization
 Imports System.IO
 Imports System.Xml
@@ -208,7 +209,7 @@ Namespace Global.DataDynamics.ActiveReports
         Private Sub subRender()
             Dim intP As Integer
             For intP = 1 To mlstPages.Count
-                Dim bmp As New Bitmap(CInt(msngW * ARControl.DPI), CInt(msngH * ARControl.DPI))
+                Dim bmp As New Bitmap(CInt(msngW * ARControl.DPI), CInt(msngH * ARControl.DPI), PixelFormat.Format24bppRgb)
                 bmp.SetResolution(ARControl.DPI, ARControl.DPI)
                 Using g As Graphics = Graphics.FromImage(bmp)
                     g.Clear(Color.White)
