@@ -75,6 +75,20 @@ Public Class ProgramFixture
                       End Sub)
         If exErr IsNot Nothing Then exErr.Throw()
     End Sub
+    ''' <summary>
+    ''' 実行中に出たメッセージボックスを閉じる
+    ''' </summary>
+    Public Sub subMsgBox_Close(ByVal act As Action)
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick, Sub()
+                                 For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                     If frm.GetType().Name = "MessageBoxForm" Then frm.Close()
+                                 Next
+                             End Sub
+        tmr.Start()
+        act()
+        tmr.Stop()
+    End Sub
     Public Shared Function fncCall(ByVal obj As Object, ByVal strName As String, ByVal ParamArray objArg() As Object) As Object
         Return obj.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(obj, objArg)
     End Function
