@@ -12,6 +12,7 @@ Public Class 設定Tests
 
     Private Sub sub設定(ByVal strButton As String, ByVal str担当者 As String, ByVal strPDF As String)
         Using frm As New FrmMT2361_設定
+            frm.Show()
             Dim dic = CType(frm.GetType().GetField("mtxt設定", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), IDictionary)
             For Each prp As Reflection.PropertyInfo In dic.Keys
                 If prp.Name = "Xml担当者" Then CType(dic(prp), TextBox).Text = str担当者
