@@ -39,6 +39,31 @@ Namespace Global.clsCommDB
     End Class
 
     ''' <summary>
+    ''' マスタクラス共通(接続・共通オブジェクト、コードの名称と一覧の読込)
+    ''' </summary>
+    Public MustInherit Class clsマスタ
+        Public mcnnMate As NpgsqlConnection
+        Public mobjcommDB As clsCommDB
+        ''' <summary>
+        ''' 会社・コードの名称を strNM に読む。無い時は False
+        ''' </summary>
+        Protected Function fnc名称_get(ByVal strTable As String, ByVal intKAISYA As Integer, ByVal lngCd As Long, ByRef strNM As String) As Boolean
+            Dim dtb As New DataTable
+            clsCommDB.psbSQL_Fill(mcnnMate, dtb, "SELECT nm FROM " & strTable & " WHERE kaisya = @p0 AND cd = @p1", intKAISYA, lngCd)
+            If dtb.Rows.Count = 0 Then Return False
+            strNM = dtb.Rows(0)("nm")
+            Return True
+        End Function
+        ''' <summary>
+        ''' 会社の全件を CD, NM でコード順に dtb に読込む
+        ''' </summary>
+        Protected Function fnc一覧_get(ByVal strTable As String, ByVal intKAISYA As Integer, ByVal dtb As DataTable) As Boolean
+            clsCommDB.psbSQL_Fill(mcnnMate, dtb, "SELECT cd AS ""CD"", nm AS ""NM"" FROM " & strTable & " WHERE kaisya = @p0 ORDER BY cd", intKAISYA)
+            Return dtb.Rows.Count > 0
+        End Function
+    End Class
+
+    ''' <summary>
     ''' 共通処理(初期設定・DB接続・メッセージ・ファイル書出)
     ''' </summary>
     Public Class clsCommDB

@@ -1,18 +1,15 @@
-Imports Npgsql
-
 Namespace Global.clsSNAME
     ''' <summary>
     ''' その他名マスタ(会社・主番号・副番号で NM, NM2, VALUE1, VALUE2)
     ''' </summary>
     Public Class clsSNAME
+        Inherits clsCommDB.clsマスタ
         Public Structure udtSNAME
             Public mintKAISYA, mintMAIN As Integer
             Public mlngSUB As Long
             Public mstrNM, mstrNM2 As String
             Public mdecVALUE1, mdecVALUE2 As Decimal
         End Structure
-        Public mcnnMate As NpgsqlConnection
-        Public mobjcommDB As clsCommDB.clsCommDB
         Public mudtSNAME(0) As udtSNAME
 
         Public Sub subその他名_Clear_All()
