@@ -204,8 +204,14 @@ Namespace Global.cls共通処理
             Next
             '大分類・分類はコンボでも選べる
             If intI = 4 Or intI = 5 Then
-                mcboFrom(intI) = fncCbo_Create(txtFrom)
-                mcboTo(intI) = fncCbo_Create(txtTo)
+                mcboFrom(intI) = New ComboBox
+                mcboTo(intI) = New ComboBox
+                For Each cbo As ComboBox In New ComboBox() {mcboFrom(intI), mcboTo(intI)}
+                    cbo.DropDownStyle = ComboBoxStyle.DropDownList
+                    cbo.DropDownWidth = 220
+                    cbo.TabStop = False
+                    AddHandler cbo.SelectedIndexChanged, AddressOf subCbo_Changed
+                Next
             End If
             For Each ctl As Control In New Control() {lbl, txtFrom, txtTo, lblKara, lblNmFrom, lblNmTo, lblNote, mbtnSel(intI), mcboFrom(intI), mcboTo(intI)}
                 If ctl IsNot Nothing Then
@@ -215,21 +221,6 @@ Namespace Global.cls共通処理
                 End If
             Next
         End Sub
-        ''' <summary>
-        ''' コード・名称の一覧。選んだコードをテキストへ入れる
-        ''' </summary>
-        Private Function fncCbo_Create(ByVal txt As NnsTextBox.NnsTextBox) As ComboBox
-            Dim cbo As New ComboBox
-            cbo.DropDownStyle = ComboBoxStyle.DropDownList
-            cbo.DropDownWidth = 220
-            cbo.TabStop = False
-            AddHandler cbo.SelectedIndexChanged, Sub(sender As Object, e As EventArgs)
-                                                     If cbo.SelectedIndex < 0 Then Exit Sub
-                                                     txt.Text = Split(CStr(cbo.SelectedItem), " ")(0)
-                                                     txt.Focus()
-                                                 End Sub
-            Return cbo
-        End Function
         ''' <summary>
         ''' 使えるファンクションキー(Fkey)をフッターのボタンに反映
         ''' </summary>
@@ -436,6 +427,16 @@ Namespace Global.cls共通処理
                 Case 5
                     RaiseEvent Frmプリント範囲_Chk2chg(intN)
             End Select
+        End Sub
+        ''' <summary>
+        ''' コンボで選んだコードをテキストへ
+        ''' </summary>
+        Private Sub subCbo_Changed(ByVal sender As Object, ByVal e As EventArgs)
+            Dim intI As Integer = CInt(sender.Tag)
+            Dim txt As NnsTextBox.NnsTextBox = If(sender Is mcboFrom(intI), mtxtFrom(intI), mtxtTo(intI))
+            If sender.SelectedIndex < 0 Then Exit Sub
+            txt.Text = Split(CStr(sender.SelectedItem), " ")(0)
+            txt.Focus()
         End Sub
         ''' <summary>
         ''' 選択ボタン: 一覧を開き、選んだコードを表示
