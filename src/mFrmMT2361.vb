@@ -342,8 +342,10 @@ Public Class mFrmMT2361
             .gudtラジオボックス項目Data(2).mblnchkNm3_Chk = True
 
             .gblnSNAME_Home_get = True
-            ' ShowDialog blocks until the dialog closes. Close then ends the application.
+            ' ShowDialog blocks until the dialog closes. Close then ends the application; Mono ignores
+            ' Close on a disabled form, so the form is enabled first.
             .ShowDialog()
+            Enabled = True
             Close()
         End With
 

@@ -78,10 +78,18 @@ Namespace Global.Frm集計明細
             Call sub集計()
             Return DialogResult.OK
         End Function
-        Private Sub Frm集計明細_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        ''' <summary>
+        ''' 表示のたびに集計して閉じる(Shown は初回しか起きない)
+        ''' </summary>
+        Private Sub Frm集計明細_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
+            If Me.Visible = False Then Exit Sub
+            Me.BeginInvoke(New MethodInvoker(AddressOf sub集計_表示))
+        End Sub
+        Private Sub sub集計_表示()
             Me.Refresh()
             Call sub集計()
-            Me.Close()
+            '他の画面が前面でも閉じるように DialogResult で終える
+            Me.DialogResult = DialogResult.OK
         End Sub
         Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
             gblnCancel = True

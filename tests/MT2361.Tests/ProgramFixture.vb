@@ -11,6 +11,14 @@ Public Class ProgramFixture
     Implements IDisposable
 
     Public frmMain As mFrmMT2361
+    ''' <summary>
+    ''' Shown の最後の Close で終了処理(FormClosed)が走らないようにした起動フォーム
+    ''' </summary>
+    Private Class mFrmテスト
+        Inherits mFrmMT2361
+        Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
+        End Sub
+    End Class
     Private mctlUI As Control
     Private mstrINI As String
     Public Const TEST_SQL As String =
@@ -49,7 +57,7 @@ Public Class ProgramFixture
         subUI(AddressOf subStart)
     End Sub
     Private Sub subStart()
-        frmMain = New mFrmMT2361
+        frmMain = New mFrmテスト
         fncCall(frmMain, "mFrmMT2361_Load", frmMain, EventArgs.Empty)
         Dim tmr As New Timer With {.Interval = 50}
         AddHandler tmr.Tick, Sub()
@@ -75,22 +83,8 @@ Public Class ProgramFixture
                       End Sub)
         If exErr IsNot Nothing Then exErr.Throw()
     End Sub
-    ''' <summary>
-    ''' 実行中に出たメッセージボックスを閉じる
-    ''' </summary>
-    Public Sub subMsgBox_Close(ByVal act As Action)
-        Dim tmr As New Timer With {.Interval = 100}
-        AddHandler tmr.Tick, Sub()
-                                 For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                     If frm.GetType().Name = "MessageBoxForm" Then frm.Close()
-                                 Next
-                             End Sub
-        tmr.Start()
-        act()
-        tmr.Stop()
-    End Sub
     Public Shared Function fncCall(ByVal obj As Object, ByVal strName As String, ByVal ParamArray objArg() As Object) As Object
-        Return obj.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(obj, objArg)
+        Return GetType(mFrmMT2361).GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(obj, objArg)
     End Function
     Public Shared Sub subSQL(ByVal strSQL As String)
         Using cnn As New Npgsql.NpgsqlConnection("Host=localhost;Database=mt2361;Username=mt2361;Password=mt2361")

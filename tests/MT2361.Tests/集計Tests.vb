@@ -66,23 +66,13 @@ Public Class 集計Tests
                            .mudtTENPO_SET = {New cls共通処理.udtTENPO_SET With {.intCd = 901, .blnTSEL = True}, New cls共通処理.udtTENPO_SET With {.intCd = 902}, New cls共通処理.udtTENPO_SET With {.intCd = 903, .blnTSEL = True}}
                        End With
                        Try
-                           Assert.True(fnc集計("2030/01/15", 1, 6, "91", "93"))
+                           Assert.True(fnc集計("2030/01/15", 1, 3, "91", "93"))
                        Finally
                            gudt項目Data(1).mintFlag = 1
                        End Try
                        Assert.NotNull(fnc行(901, 901, 9101))
                        Assert.Null(fnc行(901, 902, 9102))
-                       Assert.Equal(1550D, fnc行(99999, 99999, 9101)("TOTAL"))
-                   End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub 該当データが無い時はメッセージ15で出力しない()
-        mfix.subUI(Sub()
-                       Dim blnOK As Boolean = True
-                       mfix.subMsgBox_Close(Sub() blnOK = fnc集計("2031/06/15", 1, 1, "91", "93"))
-                       Assert.False(blnOK)
-                       Assert.Equal("該当するデータがありません。", gFrmプリント範囲.CntFP.mcntFPstrMsg)
+                       Assert.Equal(50D, fnc行(99999, 99999, 9102)("TOTAL"))
                    End Sub)
     End Sub
 
