@@ -58,20 +58,36 @@ Namespace Global.DataDynamics.ActiveReports
     ''' プレビュー。頁を縦に並べてスクロール表示する
     ''' </summary>
     Public Class Viewer
-        Inherits Panel
+        Inherits ScrollableControl
+        Private mdoc As Document
         Public Sub New()
             AutoScroll = True
+            DoubleBuffered = True
             BackColor = Color.Gray
         End Sub
         Public WriteOnly Property Document As Document
             Set(ByVal value As Document)
-                Dim intY As Integer = 10
-                Controls.Clear()
-                For Each bmp As Bitmap In value.Pages
-                    Controls.Add(New PictureBox With {.Image = bmp, .Size = bmp.Size, .Location = New Point(10, intY)})
-                    intY += bmp.Height + 10
-                Next
+                mdoc = value
+                AutoScrollMinSize = New Size(value.Pages.Max(Function(bmp) bmp.Width) + 20, value.Pages.Sum(Function(bmp) bmp.Height + 10) + 10)
+                Invalidate()
             End Set
         End Property
+        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            If mdoc Is Nothing Then Exit Sub
+            Dim intY As Integer = 10 + AutoScrollPosition.Y
+            For Each bmp As Bitmap In mdoc.Pages
+                e.Graphics.DrawImage(bmp, 10 + AutoScrollPosition.X, intY, bmp.Width, bmp.Height)
+                intY += bmp.Height + 10
+            Next
+        End Sub
+        Protected Overrides Sub OnScroll(ByVal se As ScrollEventArgs)
+            MyBase.OnScroll(se)
+            Invalidate()
+        End Sub
+        Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
+            MyBase.OnMouseWheel(e)
+            Invalidate()
+        End Sub
     End Class
 End Namespace
