@@ -23,6 +23,9 @@ Public Class mFrmRptPrint
         End With
     End Sub
 
+    ''' <summary>
+    ''' 即印字・ＰＤＦは出力後に DialogResult で閉じる(他の画面が前面でも閉じるように)
+    ''' </summary>
     Private Sub mFrmRptPrint_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim strPrinter As String
 
@@ -46,10 +49,10 @@ Public Class mFrmRptPrint
                     strPrinter = gstrIniプリンター
                 End If
                 mobjRpt.Document.Print(strPrinter)
-                Me.Close()
+                Me.DialogResult = DialogResult.OK
             Case 3  'ＰＤＦ
                 mobjRpt.Document.ExportPdf(gobjCommDB.mstrCSV_Write_File_Name)
-                Me.Close()
+                Me.DialogResult = DialogResult.OK
         End Select
     End Sub
 
