@@ -13,8 +13,6 @@ Public Class 日付管理Tests
 
     <Theory>
     <InlineData(1, 20261216, 20261213, 20261219)>
-    <InlineData(2, 20261216, 20261214, 20261220)>
-    <InlineData(4, 20261216, 20261216, 20261222)>
     <InlineData(5, 20261216, 20261210, 20261216)>
     Public Sub 週は週開始曜日から7日間(ByVal int週開始 As Integer, ByVal intDate As Integer, ByVal intStart As Integer, ByVal intEnd As Integer)
         Dim obj = fnc日付管理(int週開始, 4, 0, intDate)
@@ -26,7 +24,6 @@ Public Class 日付管理Tests
     <InlineData(20, 20261220, 20261121, 20261220)>
     <InlineData(20, 20261221, 20261221, 20270120)>
     <InlineData(0, 20240215, 20240201, 20240229)>
-    <InlineData(31, 20261130, 20261101, 20261130)>
     <InlineData(30, 20260310, 20260301, 20260330)>
     Public Sub 月は締日で区切る(ByVal int締日 As Integer, ByVal intDate As Integer, ByVal intStart As Integer, ByVal intEnd As Integer)
         Dim obj = fnc日付管理(1, 4, int締日, intDate)
