@@ -28,4 +28,16 @@ Public Class 起動Tests
         Dim obj As New clsCommDB.clsCommDB With {.mstrPATH = IO.Path.GetTempPath()}
         Assert.False(obj.pfc共通開始(Nothing))
     End Sub
+
+    <Fact>
+    Public Sub ＣＳＶ行はShift_JISで新規と追記に書き書けない時はFalse()
+        Dim obj As New clsCommDB.clsCommDB With {.mstrCSV_Write_File_Name = IO.Path.GetTempFileName()}
+        Assert.True(obj.pfcCSV_Write_Item("MT2361", False, "古い行"))
+        Assert.True(obj.pfcCSV_Write_Item("MT2361", False, "見出し"))
+        Assert.True(obj.pfcCSV_Write_Item("MT2361", True, "明細"))
+        Assert.Equal({"見出し", "明細"}, IO.File.ReadAllLines(obj.mstrCSV_Write_File_Name, Text.Encoding.GetEncoding("Shift_JIS")))
+        IO.File.Delete(obj.mstrCSV_Write_File_Name)
+        obj.mstrCSV_Write_File_Name = "/nonexistent_dir/x.csv"
+        Assert.False(obj.pfcCSV_Write_Item("MT2361", True, "明細"))
+    End Sub
 End Class
