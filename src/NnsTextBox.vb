@@ -5,26 +5,18 @@ Namespace Global.NnsTextBox
     Public Class NnsTextBox
         Inherits TextBox
         Private Shared mencSJIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
-        Private mintMaxByte As Integer
         ''' <summary>
         ''' 最大バイト数(0は制限なし)
         ''' </summary>
         Public Property NnsMaxByte As Integer
-            Get
-                Return mintMaxByte
-            End Get
-            Set(ByVal value As Integer)
-                mintMaxByte = value
-            End Set
-        End Property
         ''' <summary>
         ''' バイト数を超えた時はカーソル直前(入力した文字)から削る
         ''' </summary>
         Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
             Dim strText As String = Me.Text
-            If mintMaxByte > 0 And mencSJIS.GetByteCount(strText) > mintMaxByte Then
+            If NnsMaxByte > 0 And mencSJIS.GetByteCount(strText) > NnsMaxByte Then
                 Dim intPos As Integer = Me.SelectionStart
-                Do While mencSJIS.GetByteCount(strText) > mintMaxByte
+                Do While mencSJIS.GetByteCount(strText) > NnsMaxByte
                     If intPos > 0 Then
                         strText = strText.Remove(intPos - 1, 1)
                         intPos -= 1

@@ -116,15 +116,10 @@ Namespace Global.DataDynamics.ActiveReports
     End Class
 
     Public Class ControlCollection
-        Inherits System.Collections.ObjectModel.Collection(Of ARControl)
-        Default Public Overloads ReadOnly Property Item(ByVal strName As String) As ARControl
-            Get
-                For Each ctl As ARControl In Me
-                    If ctl.Name = strName Then Return ctl
-                Next
-                Return Nothing
-            End Get
-        End Property
+        Inherits System.Collections.ObjectModel.KeyedCollection(Of String, ARControl)
+        Protected Overrides Function GetKeyForItem(ByVal ctl As ARControl) As String
+            Return ctl.Name
+        End Function
     End Class
 #End Region
 
@@ -167,15 +162,10 @@ Namespace Global.DataDynamics.ActiveReports
     End Class
 
     Public Class SectionCollection
-        Inherits System.Collections.ObjectModel.Collection(Of Section)
-        Default Public Overloads ReadOnly Property Item(ByVal strName As String) As Section
-            Get
-                For Each sec As Section In Me
-                    If sec.Name = strName Then Return sec
-                Next
-                Return Nothing
-            End Get
-        End Property
+        Inherits System.Collections.ObjectModel.KeyedCollection(Of String, Section)
+        Protected Overrides Function GetKeyForItem(ByVal sec As Section) As String
+            Return sec.Name
+        End Function
     End Class
 #End Region
 
