@@ -337,8 +337,8 @@ Public Class RptMT2361_Out
                 CType(GrpHKey.Controls(strName), DataDynamics.ActiveReports.Label).Text = ""
             Next
 
-            ' Row n of gdtbSub names column n. gdtbSub must hold at most fifty rows, since only
-            ' lblH01 to lblH50 exist.
+            ' Row n of gdtbSub names column n. Fncデータ取得実行 keeps gdtbSub within fifty rows,
+            ' since only lblH01 to lblH50 exist.
             For intI = 1 To gdtbSub.Rows.Count
                 dtrSub = gdtbSub.Rows(intI - 1)
                 strName = "lblH" & Format(intI, "00")

@@ -1141,7 +1141,7 @@ Public Class mFrmMT2361
                 ' 1235. Each line ends with a comma, like the header.
                 strCsvData = strCsvData & Format(CDec(rowData("SIIRE")), "#0") & ","
                 strCsvData = strCsvData & CStr(rowData("NAME")) & ","
-                ' Reads DKEI01 up to the gdtbSub row count. The category count must stay within
+                ' Reads DKEI01 up to the gdtbSub row count, which Fncデータ取得実行 keeps within
                 ' the 50 DKEI columns defined in subMainDataTable_Set.
                 For intCNT2 = 1 To gdtbSub.Rows.Count
                     strNo = "DKEI" & Format(intCNT2, "00")
@@ -1310,7 +1310,8 @@ PROC_EXIT:
     End Sub
     ''' <summary>
     ''' gdtbSub maps a category code to its 1-based column number NO. A code outside the chosen
-    ''' From–To range is not found, and its amount goes into neither a category column nor TOTAL.
+    ''' From–To range, or past the 50th code in it, is not found, and its amount goes into neither
+    ''' a category column nor TOTAL.
     ''' </summary>
     Private Sub subMain_Update(ByVal intType As Integer, ByVal rowFind As DataRow, ByVal dROW As DataRow)
 
@@ -1329,8 +1330,8 @@ PROC_EXIT:
 
     End Sub
     ''' <summary>
-    ''' intItem is the NO from gdtbSub: 1 selects DKEI01 and so on up to 50 for DKEI50. TOTAL is
-    ''' added after the Select, so a NO above 50 still adds to TOTAL while matching no column.
+    ''' intItem is the NO from gdtbSub: 1 selects DKEI01 and so on up to 50 for DKEI50, the highest
+    ''' NO that Fncデータ取得実行 gives. TOTAL is added after the Select.
     ''' </summary>
     Private Sub subMain_Update_sub(ByVal intType As Integer, ByVal rowFind As DataRow, ByVal dROW As DataRow, ByVal intItem As Integer)
         Select Case intItem
@@ -2125,13 +2126,14 @@ PROC_EXIT:
                     ' The text boxes convert implicitly to Integer, and the range includes both
                     ' ends. NO is numbered in the master table's row order, and that same order
                     ' gives the CSV header columns. For example, master codes 5, 10, 15, 20, 25
-                    ' with From 10 and To 20 give 10→NO 1, 15→NO 2, 20→NO 3.
+                    ' with From 10 and To 20 give 10→NO 1, 15→NO 2, 20→NO 3. Only the first 50 codes
+                    ' get a NO, one for each of the 50 DKEI columns; later codes get no column.
                     intI = .txt分類From.Text
                     intC = .txt分類To.Text
                     For pintCnt = 0 To .gdtbBunri.Rows.Count - 1
 
                         rowData = .gdtbBunri.Rows(pintCnt)
-                        If CInt(rowData("CD")) < intI Or CInt(rowData("CD")) > intC Then
+                        If CInt(rowData("CD")) < intI Or CInt(rowData("CD")) > intC Or intCount >= 50 Then
 
                         Else
                             intCount = intCount + 1
@@ -2150,7 +2152,7 @@ PROC_EXIT:
                     For pintCnt = 0 To .gdtbDbnri.Rows.Count - 1
 
                         rowData = .gdtbDbnri.Rows(pintCnt)
-                        If CInt(rowData("CD")) < intI Or CInt(rowData("CD")) > intC Then
+                        If CInt(rowData("CD")) < intI Or CInt(rowData("CD")) > intC Or intCount >= 50 Then
 
                         Else
                             intCount = intCount + 1

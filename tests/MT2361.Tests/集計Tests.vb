@@ -94,6 +94,34 @@ Public Class 集計Tests
     End Sub
 
     <Fact>
+    Public Sub 分類が50を超える範囲でもＣＳＶと帳票は50列まで出す()
+        Dim strFile As String = IO.Path.GetTempFileName()
+        mfix.subUI(Sub()
+                       Dim dtb As DataTable = gFrmプリント範囲.gdtbBunri
+                       Dim intCnt As Integer = dtb.Rows.Count
+                       For intCd As Integer = 94 To 141
+                           dtb.Rows.Add(intCd, "分類" & intCd)
+                       Next
+                       Try
+                           Assert.True(fnc集計("2030/01/15", 1, 3, "91", "141"))
+                           gobjCommDB.mstrCSV_Write_File_Name = strFile
+                           Assert.True(ProgramFixture.fncCall(mfix.frmMain, "fncCSV_Write_Head"))
+                           Assert.True(ProgramFixture.fncCall(mfix.frmMain, "fncCSV_Write_Item"))
+                           Dim rpt As New RptMT2361_Out
+                           rpt.Run()
+                       Finally
+                           Do While dtb.Rows.Count > intCnt
+                               dtb.Rows.RemoveAt(intCnt)
+                           Loop
+                       End Try
+                   End Sub)
+        Dim strLine() As String = IO.File.ReadAllLines(strFile, Text.Encoding.GetEncoding("Shift_JIS"))
+        Assert.EndsWith(",分類140,合計,", strLine(2))
+        Assert.Equal("901,グループ１,901,テスト店Ａ,9101,テスト仕入Ａ,1000,500," & String.Join(",", Enumerable.Repeat("0", 48)) & ",1500,", strLine(3))
+        IO.File.Delete(strFile)
+    End Sub
+
+    <Fact>
     Public Sub 帳票は同じ頁をスプールとＰＤＦに出す()
         Dim strDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "mt2361_test_spool")
         Dim strPdf As String = IO.Path.Combine(strDir, "out.PDF")
