@@ -536,7 +536,7 @@ Public Class mFrmMT2361
     Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
         With gudtチェックボックス項目Data(intI)
             .mintFlag = CInt(strData(1))
-            .mstrGbxNm = CStr(strData(2))
+            .mstrGbxNm = strData(2)
             .mintLocationX = CInt(strData(3))
             .mintLocationY = CInt(strData(4))
             .mintSizeWidth = CInt(strData(5))
@@ -544,35 +544,35 @@ Public Class mFrmMT2361
             .mblnchkNm1Flag = CBool(strData(7))
             .mintchkNm1_X = CInt(strData(8))
             .mintchkNm1_Y = CInt(strData(9))
-            .mstrchkNm1 = CStr(strData(10)).Trim
+            .mstrchkNm1 = strData(10).Trim
             .mblnchkNm2Flag = CBool(strData(11))
             .mintchkNm2_X = CInt(strData(12))
             .mintchkNm2_Y = CInt(strData(13))
-            .mstrchkNm2 = CStr(strData(14)).Trim
+            .mstrchkNm2 = strData(14).Trim
             .mblnchkNm3Flag = CBool(strData(15))
             .mintchkNm3_X = CInt(strData(16))
             .mintchkNm3_Y = CInt(strData(17))
-            .mstrchkNm3 = CStr(strData(18)).Trim
+            .mstrchkNm3 = strData(18).Trim
             .mblnchkNm4Flag = CBool(strData(19))
             .mintchkNm4_X = CInt(strData(20))
             .mintchkNm4_Y = CInt(strData(21))
-            .mstrchkNm4 = CStr(strData(22)).Trim
+            .mstrchkNm4 = strData(22).Trim
             .mblnchkNm5Flag = CBool(strData(23))
             .mintchkNm5_X = CInt(strData(24))
             .mintchkNm5_Y = CInt(strData(25))
-            .mstrchkNm5 = CStr(strData(26)).Trim
+            .mstrchkNm5 = strData(26).Trim
             .mblnchkNm6Flag = CBool(strData(27))
             .mintchkNm6_X = CInt(strData(28))
             .mintchkNm6_Y = CInt(strData(29))
-            .mstrchkNm6 = CStr(strData(30)).Trim
+            .mstrchkNm6 = strData(30).Trim
             .mblnchkNm7Flag = CBool(strData(31))
             .mintchkNm7_X = CInt(strData(32))
             .mintchkNm7_Y = CInt(strData(33))
-            .mstrchkNm7 = CStr(strData(34)).Trim
+            .mstrchkNm7 = strData(34).Trim
             .mblnchkNm8Flag = CBool(strData(35))
             .mintchkNm8_X = CInt(strData(36))
             .mintchkNm8_Y = CInt(strData(37))
-            .mstrchkNm8 = CStr(strData(38)).Trim
+            .mstrchkNm8 = strData(38).Trim
         End With
     End Sub
     ''' <summary>
@@ -581,7 +581,7 @@ Public Class mFrmMT2361
     Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
         With gudtラジオボックス項目Data(intI)
             .mintFlag = CInt(strData(1))
-            .mstrGbxNm = CStr(strData(2))
+            .mstrGbxNm = strData(2)
             .mintLocationX = CInt(strData(3))
             .mintLocationY = CInt(strData(4))
             .mintSizeWidth = CInt(strData(5))
@@ -589,35 +589,35 @@ Public Class mFrmMT2361
             .mblnchkNm1Flag = CBool(strData(7))
             .mintchkNm1_X = CInt(strData(8))
             .mintchkNm1_Y = CInt(strData(9))
-            .mstrchkNm1 = CStr(strData(10)).Trim
+            .mstrchkNm1 = strData(10).Trim
             .mblnchkNm2Flag = CBool(strData(11))
             .mintchkNm2_X = CInt(strData(12))
             .mintchkNm2_Y = CInt(strData(13))
-            .mstrchkNm2 = CStr(strData(14)).Trim
+            .mstrchkNm2 = strData(14).Trim
             .mblnchkNm3Flag = CBool(strData(15))
             .mintchkNm3_X = CInt(strData(16))
             .mintchkNm3_Y = CInt(strData(17))
-            .mstrchkNm3 = CStr(strData(18)).Trim
+            .mstrchkNm3 = strData(18).Trim
             .mblnchkNm4Flag = CBool(strData(19))
             .mintchkNm4_X = CInt(strData(20))
             .mintchkNm4_Y = CInt(strData(21))
-            .mstrchkNm4 = CStr(strData(22)).Trim
+            .mstrchkNm4 = strData(22).Trim
             .mblnchkNm5Flag = CBool(strData(23))
             .mintchkNm5_X = CInt(strData(24))
             .mintchkNm5_Y = CInt(strData(25))
-            .mstrchkNm5 = CStr(strData(26)).Trim
+            .mstrchkNm5 = strData(26).Trim
             .mblnchkNm6Flag = CBool(strData(27))
             .mintchkNm6_X = CInt(strData(28))
             .mintchkNm6_Y = CInt(strData(29))
-            .mstrchkNm6 = CStr(strData(30)).Trim
+            .mstrchkNm6 = strData(30).Trim
             .mblnchkNm7Flag = CBool(strData(31))
             .mintchkNm7_X = CInt(strData(32))
             .mintchkNm7_Y = CInt(strData(33))
-            .mstrchkNm7 = CStr(strData(34)).Trim
+            .mstrchkNm7 = strData(34).Trim
             .mblnchkNm8Flag = CBool(strData(35))
             .mintchkNm8_X = CInt(strData(36))
             .mintchkNm8_Y = CInt(strData(37))
-            .mstrchkNm8 = CStr(strData(38)).Trim
+            .mstrchkNm8 = strData(38).Trim
         End With
     End Sub
     ''' <summary>
@@ -626,7 +626,7 @@ Public Class mFrmMT2361
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
 
         With gudt項目Data(intI)
-            .mstrName = CStr(strData(1))
+            .mstrName = strData(1)
             .mintFlag = CInt(strData(2))
             .mintKey = CInt(strData(3))
             .mintPosX = CInt(strData(4))
@@ -636,7 +636,7 @@ Public Class mFrmMT2361
             .mintHome = CInt(strData(8))
             .mintOrder = CInt(strData(9))
             .mintNoteFlag = CInt(strData(10))
-            .mstrNoteContents = CStr(strData(11))
+            .mstrNoteContents = strData(11)
             ' ToTxtFlag is read only when the item flag is 1. Any other flag gets 0, so only the
             ' From value is used.
             If .mintFlag = 1 Then
@@ -646,16 +646,16 @@ Public Class mFrmMT2361
             End If
             ' Item 16 (品番) keeps its range as text, because its default bounds are not numbers.
             If intI = 16 Then
-                .mstrInitFrom = CStr(strData(13))
-                .mstrInitTo = CStr(strData(14)).Trim
+                .mstrInitFrom = strData(13)
+                .mstrInitTo = strData(14).Trim
             Else
                 .mlngInitFrom = CLng(strData(13))
                 .mlngInitTo = CLng(strData(14))
             End If
             .mintNnsMaxByte = CInt(strData(15))
             .mintCopyFlag = CInt(strData(16))
-            .mstrMemo1 = CStr(strData(17))
-            .mstrMemo2 = CStr(strData(18))
+            .mstrMemo1 = strData(17)
+            .mstrMemo2 = strData(18)
         End With
 
     End Sub
@@ -685,36 +685,36 @@ Public Class mFrmMT2361
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
 
         With gudt帳票ヘッダー項目Data(intI)
-            .mstrHeaderNm1 = CStr(strData(1))
-            .mstrHeaderNm2 = CStr(strData(2))
-            .mstrHeaderNm3 = CStr(strData(3))
-            .mstrHeaderNm4 = CStr(strData(4))
-            .mstrHeaderNm5 = CStr(strData(5))
-            .mstrHeaderNm6 = CStr(strData(6))
-            .mstrHeaderNm7 = CStr(strData(7))
-            .mstrHeaderNm8 = CStr(strData(8))
-            .mstrHeaderNm9 = CStr(strData(9))
-            .mstrHeaderNm10 = CStr(strData(10))
-            .mstrHeaderNm11 = CStr(strData(11))
-            .mstrHeaderNm12 = CStr(strData(12))
-            .mstrHeaderNm13 = CStr(strData(13))
-            .mstrHeaderNm14 = CStr(strData(14))
-            .mstrHeaderNm15 = CStr(strData(15))
-            .mstrHeaderNm16 = CStr(strData(16))
-            .mstrHeaderNm17 = CStr(strData(17))
-            .mstrHeaderNm18 = CStr(strData(18))
-            .mstrHeaderNm19 = CStr(strData(19))
-            .mstrHeaderNm20 = CStr(strData(20))
-            .mstrHeaderNm21 = CStr(strData(21))
-            .mstrHeaderNm22 = CStr(strData(22))
-            .mstrHeaderNm23 = CStr(strData(23))
-            .mstrHeaderNm24 = CStr(strData(24))
-            .mstrHeaderNm25 = CStr(strData(25))
-            .mstrHeaderNm26 = CStr(strData(26))
-            .mstrHeaderNm27 = CStr(strData(27))
-            .mstrHeaderNm28 = CStr(strData(28))
-            .mstrHeaderNm29 = CStr(strData(29))
-            .mstrHeaderNm30 = CStr(strData(30))
+            .mstrHeaderNm1 = strData(1)
+            .mstrHeaderNm2 = strData(2)
+            .mstrHeaderNm3 = strData(3)
+            .mstrHeaderNm4 = strData(4)
+            .mstrHeaderNm5 = strData(5)
+            .mstrHeaderNm6 = strData(6)
+            .mstrHeaderNm7 = strData(7)
+            .mstrHeaderNm8 = strData(8)
+            .mstrHeaderNm9 = strData(9)
+            .mstrHeaderNm10 = strData(10)
+            .mstrHeaderNm11 = strData(11)
+            .mstrHeaderNm12 = strData(12)
+            .mstrHeaderNm13 = strData(13)
+            .mstrHeaderNm14 = strData(14)
+            .mstrHeaderNm15 = strData(15)
+            .mstrHeaderNm16 = strData(16)
+            .mstrHeaderNm17 = strData(17)
+            .mstrHeaderNm18 = strData(18)
+            .mstrHeaderNm19 = strData(19)
+            .mstrHeaderNm20 = strData(20)
+            .mstrHeaderNm21 = strData(21)
+            .mstrHeaderNm22 = strData(22)
+            .mstrHeaderNm23 = strData(23)
+            .mstrHeaderNm24 = strData(24)
+            .mstrHeaderNm25 = strData(25)
+            .mstrHeaderNm26 = strData(26)
+            .mstrHeaderNm27 = strData(27)
+            .mstrHeaderNm28 = strData(28)
+            .mstrHeaderNm29 = strData(29)
+            .mstrHeaderNm30 = strData(30)
         End With
 
     End Sub
