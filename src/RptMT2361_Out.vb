@@ -20,7 +20,6 @@ Public Class RptMT2361_Out
     Dim intTENPO As Integer
     Dim intBUSYO As Integer
     Dim strDkei As String
-    Dim strDSUB As String
     Dim intI As Integer
 
     Private Sub RptMT2361_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DataInitialize
@@ -177,8 +176,7 @@ Public Class RptMT2361_Out
         ' DKEI01 to DKEI50. A missing column or a DBNull value throws here.
         For intI = 1 To 50
             strDkei = "DKEI" & Format(intI, "00")
-            strDSUB = "DKEI" & Format(intI, "00")
-            Fields(strDkei).Value = Format(CDec(Row(strDSUB)), "#,##0")
+            Fields(strDkei).Value = Format(CDec(Row(strDkei)), "#,##0")
         Next
 
         ' All five total fields get the same value. Only the one whose band was chosen in

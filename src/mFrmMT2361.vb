@@ -950,7 +950,6 @@ Public Class mFrmMT2361
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
 
-        Dim strERR_Message As String
         Dim intERR_End_Status As Integer
         With gobjCommDB
             If .FncGET_MSG(26, 26) = True Then
@@ -972,7 +971,6 @@ Public Class mFrmMT2361
         gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
-        strERR_Message = gobjCommDB.mstrCSV_Write_File_Name
         intERR_End_Status = gobjCommDB.mintCSV_Write_Status
         Select Case intERR_End_Status
             Case 0
@@ -1730,7 +1728,6 @@ PROC_EXIT:
 
         End With
 
-        e = 0
     End Sub
     ''' <summary>
     ''' While the dialog reports an input error, every output key stops here with message 17.
@@ -2027,7 +2024,6 @@ PROC_EXIT:
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
 
-        Dim strINI_Message As String
         Dim intINI_Write_File As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -2036,7 +2032,6 @@ PROC_EXIT:
         gobjCommDB.mstrCSV_Write_Filter = "PDFファイル(*.pdf)|*.PDF"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
-        strINI_Message = gobjCommDB.mstrCSV_Write_File_Name
         intINI_Write_File = gobjCommDB.mintCSV_Write_Status
         Select Case intINI_Write_File
             Case 0
