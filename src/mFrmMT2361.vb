@@ -1703,7 +1703,7 @@ PROC_EXIT:
                             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                             ' For PDF, the report form is shown only when the save dialog returned
                             ' status 0.
-                            intINI_ERR_File = subPDFFile_Out()
+                            intINI_ERR_File = fncPDFFile_Out()
                             If intINI_ERR_File = 0 Then
                                 gintPrintType = 3
 
@@ -2022,7 +2022,7 @@ PROC_EXIT:
     ''' Reuses the CSV save dialog of gobjCommDB with a PDF title, name and filter. Returns the
     ''' dialog status: 0 chosen, 1 no path, 2 cancelled, anything else an error.
     ''' </summary>
-    Private Function subPDFFile_Out() As Integer
+    Private Function fncPDFFile_Out() As Integer
 
         Dim intINI_Write_File As Integer
 
